@@ -1,0 +1,53 @@
+Option Compare Text
+Option Explicit On
+Option Strict On
+
+Imports System.IO
+
+Module ModWIndowsShortCut
+
+    ''' <summary>
+    ''' Checks the .lnk files directly inside the given folder, not in its subfolders. It reports
+    ''' shortcuts whose target is neither an existing file nor an existing folder.
+    ''' </summary>
+    Public Sub ScanFolder(ByVal sFolScan As String)
+
+        Dim sTmp As String
+        Dim dirInfo As DirectoryInfo
+        Dim sCurrentLink As IWshRuntimeLibrary.IWshShortcut
+        Dim subDirs() As DirectoryInfo
+        Dim aryFiles() As String
+        Dim sObjPath As String
+        Dim objShell As IWshRuntimeLibrary.WshShell
+
+        Try
+            objShell = New IWshRuntimeLibrary.WshShellClass
+            dirInfo = New DirectoryInfo(sFolScan)
+            subDirs = dirInfo.GetDirectories("*.*")
+            aryFiles = Directory.GetFiles(sFolScan)
+            For Each sTmp In aryFiles
+                If bCancelRegistryScanning = True Then Exit Sub
+                ' The test looks for .lnk anywhere in the full path and ignores case.
+                If InStr(1, sTmp, ".lnk", CompareMethod.Text) > 0 Then
+                    sCurrentLink = CType(objShell.CreateShortcut(sTmp), IWshRuntimeLibrary.IWshShortcut)
+                    sObjPath = sCurrentLink.TargetPath
+                    ShowScanningStatus(sObjPath)
+                    ' Both Dir calls must come back empty. The first finds files and the second
+                    ' also finds folders, so shortcuts to existing folders are not reported.
+                    If Dir(sObjPath, FileAttribute.Normal) = "" And (Dir(sObjPath, FileAttribute.Directory) = "") Then
+                        ' The shortcut's own path is passed in the hive position and its target in
+                        ' the key position.
+                        RepairRegistryError("29", sTmp, sObjPath, "", 3004429, "")
+                    End If
+                    sCurrentLink = Nothing
+                    sObjPath = Nothing
+                End If
+                Windows.Forms.Application.DoEvents()
+            Next
+        Catch ex As Exception
+            MakeErroLog(DateTime.Now.ToLongDateString & " - " & DateTime.Now.ToLongTimeString, Err.Number, Err.Description, "ScanFolder", "ModWIndowsShortCut", "MelteZo")
+        End Try
+
+    End Sub
+
+End Module
