@@ -463,5 +463,9 @@ Public Class FrmBackupSettings
         '
         On Error Resume Next
         '
+        Dim hFileNum As Integer = FreeFile()
+        FileOpen(hFileNum, Application.StartupPath & sErrorLogFileName, OpenMode.Append)
+        PrintLine(hFileNum, sLongDateTime & " - " & sErrorNumber & " - " & sErrDesc & " - " & sProcedure & " - " & sModName & " - " & sProductName)
+        FileClose(hFileNum)
     End Sub
 End Class
