@@ -545,5 +545,9 @@ Module ModActiveX
     End Sub
     Public Sub MakeErroLog(ByVal sLongDateTime As String, ByVal sErrorNumber As Integer, ByVal sErrDesc As String, ByVal sProcedure As String, ByVal sModName As String, ByVal sProductName As String)
         On Error Resume Next
+        Dim iFNo As Integer = FreeFile()
+        FileOpen(iFNo, Application.StartupPath & "\ErrorLogFile.txt", OpenMode.Append)
+        PrintLine(iFNo, sLongDateTime & " - " & sErrorNumber & " - " & sErrDesc & " - " & sProcedure & " - " & sModName & " - " & sProductName)
+        FileClose(iFNo)
     End Sub
 End Module
