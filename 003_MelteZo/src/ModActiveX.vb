@@ -54,9 +54,10 @@ Module ModActiveX
     Public bCancelRegistryScanning As Boolean
     Public sRegistry_BackDate As String
     ''' <summary>
-    ''' The backup folder and log file sit beside the executable.
+    ''' The backup folder and log file sit beside the executable; the folder is named relative to
+    ''' it, and its callers put Application.StartupPath in front.
     ''' </summary>
-    Public sBackUp_Fol_GLB As String = Application.StartupPath & "\torrinor_pcerrors"
+    Public sBackUp_Fol_GLB As String = "\torrinor_pcerrors"
     Public sBackUp_File_GLB As String = Application.StartupPath & "\torrinor_pcerrors.ini"
     Public Sub ShowScanningStatus(ByVal sFile As String)
         Try

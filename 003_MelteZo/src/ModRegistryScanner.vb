@@ -560,7 +560,7 @@ Module ModRegistryScanner
             Dim RegiSubKey As RegistryKey
             Dim Matrix_Strings() As String
 
-            RegiSubKey = RegistryObject.OpenSubKey(sKeyPath, True)
+            RegiSubKey = Mainkey.OpenSubKey(sKeyPath, True)
 
             Matrix_Strings = Split(sKeyData, Chr(13) & Chr(10))
             RegiSubKey.SetValue(sKeyName, Matrix_Strings, RegistryValueKind.MultiString)

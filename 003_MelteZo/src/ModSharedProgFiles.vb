@@ -64,7 +64,7 @@ Module ModSharedProgFiles
 
                 If bCancelRegistryScanning = True Then Exit Sub
 
-                If IsKeyHasFullPermission(ObjRegPath, sTmp) = True Then
+                If IsKeyHasFullPermission(sRootKey, sTmp) = True Then
                     sTmpKey = sRootKey.OpenSubKey(sTmp, True)
                     If sTmpKey IsNot Nothing Then
                         GetSharedToolsKeyValue(sTmpKey, sRootDrive, sScanSection)
