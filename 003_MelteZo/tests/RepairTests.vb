@@ -194,12 +194,14 @@ Public Class RepairTests
 
     Public Shared Sub CancelledThenRepaired(ByVal frm As FrmRegistryCleaner)
         Plant(Registry.ClassesRoot, "CLSID\{4}\InprocServer32", "A", Missing("a.dll"), "B", Missing("b.dll"), "C", Missing("c.dll"))
-        Dim canceller As New Timer With {.Interval = 300}
-        AddHandler canceller.Tick, Sub()
-                                       canceller.Stop()
-                                       Click(frm.btnCancel)
-                                   End Sub
-        canceller.Start()
+        ' Cancel is clicked once, as soon as the first repair is counted, while the walk goes on.
+        Dim bClicked As Boolean = False
+        AddHandler frm.lblRegistryErrors.TextChanged, Sub()
+                                                        If Not bClicked AndAlso frm.lblRegistryErrors.Text = "1" Then
+                                                            bClicked = True
+                                                            Click(frm.btnCancel)
+                                                        End If
+                                                    End Sub
         Click(frm.btnRepairNow)
         Assert.Equal("1", frm.lblRegistryErrors.Text)
         Assert.Equal(2, Reopened(Registry.ClassesRoot, "CLSID\{4}\InprocServer32").GetValueNames().Length)
