@@ -520,12 +520,11 @@ Public Class FrmRegistryCleaner
                 sLine = DecryptData(LineInput(hFile))
                 If Not sLine Is Nothing Then
                     sArray = Split(sLine, "^^^^")
-                    ' Only lines whose date field equals the chosen entry are restored and
-                    ' collected for removal. With no date chosen, Text is empty and no line
-                    ' matches.
+                    ' Only lines whose date field equals the chosen entry are restored, and only
+                    ' those restored are collected for removal. With no date chosen, Text is empty
+                    ' and no line matches.
                     If sArray(6) = cmbRestoreDateRegistry.Text Then
-                        colTemp.Add(sLine)
-                        RestoreErrors(sLine)
+                        If RestoreErrors(sLine) Then colTemp.Add(sLine)
                     End If
                 End If
                 Windows.Forms.Application.DoEvents()
@@ -535,20 +534,23 @@ Public Class FrmRegistryCleaner
             FileClose(hFile)
             ReMakeRegistryRepairFile(colTemp)
             MsgBox("Selected Dates Errors were restored.", MsgBoxStyle.Information, Application.ProductName)
-
-            'ENABLE BUTTON
-            Me.Cursor = Cursors.Default
-            PictureBox2.Visible = False
-            Label2.Visible = False
-
-            BtnOptimize.Enabled = True
-            BtnRestoreCenter.Enabled = True
-            cmbRestoreDateRegistry.Enabled = True
-            Button3.Enabled = True
             colTemp = Nothing
         Catch ex As Exception
             ModActiveX.MakeErroLog(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString, Err.Number, Err.Description, "Button3_Click", "FrmRegistryCleaner", "MelteZo")
         End Try
+        ' These lines sit after the Try so the file is closed and the window unlocked even when a
+        ' line fails to parse.
+        FileClose(hFile)
+
+        'ENABLE BUTTON
+        Me.Cursor = Cursors.Default
+        PictureBox2.Visible = False
+        Label2.Visible = False
+
+        BtnOptimize.Enabled = True
+        BtnRestoreCenter.Enabled = True
+        cmbRestoreDateRegistry.Enabled = True
+        Button3.Enabled = True
         BtnOptimize.Visible = True
         Button2.Enabled = True
     End Sub
@@ -609,7 +611,7 @@ Public Class FrmRegistryCleaner
             ModActiveX.MakeErroLog(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString, Err.Number, Err.Description, "IsItemPresentIsCollection", "FrmRegistryCleaner", "MelteZo")
         End Try
     End Function
-    Private Sub RestoreErrors(ByVal sLine As String)
+    Private Function RestoreErrors(ByVal sLine As String) As Boolean
         Dim sArray() As String
         Dim pRegKey As RegistryKey
         Dim sTempKey As String
@@ -621,9 +623,11 @@ Public Class FrmRegistryCleaner
             ' A first field of "29" marks a file backup. Field 2 is the name of the saved copy in
             ' the backup folder under the startup path, and field 1 is where it is copied back to.
             ' The copy runs before the delete, so if FileCopy throws, the saved copy is kept.
+            ' The result tells whether the entry was restored; a failure returns False.
             If sArray(0) = "29" Then
                 FileCopy(System.Windows.Forms.Application.StartupPath & sBackUp_Fol_GLB & "\" & sArray(2), sArray(1))
                 DeleteFileCompletely(System.Windows.Forms.Application.StartupPath & sBackUp_Fol_GLB & "\" & sArray(2), False)
+                RestoreErrors = True
             Else
                 ' Any other line is a registry fix. Field 1 names the root key, field 2 is the
                 ' subkey path, and fields 3 to 5 go to SaveToRegistry unchanged. Field 6, the
@@ -638,12 +642,12 @@ Public Class FrmRegistryCleaner
                     sTemp = Mid$(sTemp, 2)
                     Windows.Forms.Application.DoEvents()
                 Loop
-                ModRegistryScanner.SaveToRegistry(pRegKey, sTemp, sArray(3), sArray(4), sArray(5))
+                RestoreErrors = ModRegistryScanner.SaveToRegistry(pRegKey, sTemp, sArray(3), sArray(4), sArray(5))
             End If
         Catch ex As Exception
             ModActiveX.MakeErroLog(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString, Err.Number, Err.Description, "RestoreErrors", "FrmRegistryCleaner", "MelteZo")
         End Try
-    End Sub
+    End Function
     Private Sub BtnOptimize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnOptimize.Click
         Try
             PnlRestore.Visible = False

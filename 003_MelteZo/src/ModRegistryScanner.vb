@@ -429,7 +429,7 @@ Module ModRegistryScanner
 
                 Case "REG_BINARY"
 
-                    'It saves Binary key with any data
+                    'It saves Binary key from the hex text of its bytes
                     SaveToRegistry = WriteBinary(RootKey, sKeyPath, sKeyName, sKeyData)
                     Exit Function
 
@@ -503,9 +503,9 @@ Module ModRegistryScanner
         Try
 
             Dim BinaryData() As Byte
-            Dim myBinaryEnCoder As New System.Text.ASCIIEncoding
 
-            BinaryData = myBinaryEnCoder.GetBytes(sKeyData)
+            ' The data is the hex text that GetKeyData makes, such as "0A 1F FF".
+            BinaryData = Array.ConvertAll(sKeyData.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries), Function(sHex) Convert.ToByte(sHex, 16))
 
             Dim RegiSubKey As RegistryKey
 
@@ -581,7 +581,7 @@ Module ModRegistryScanner
 
             RegiSubKey = Mainkey.OpenSubKey(sKeyPath, True)
 
-            RegiSubKey.SetValue(sKeyName, Val(sKeyData), RegistryValueKind.QWord)
+            RegiSubKey.SetValue(sKeyName, CLng(sKeyData), RegistryValueKind.QWord)
             RegiSubKey.Close()
 
             WriteQword = True

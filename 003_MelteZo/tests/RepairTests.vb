@@ -225,6 +225,8 @@ Public Class RepairTests
         fonts.SetValue("E", "%SystemRoot%\Fonts\gone2.ttf", RegistryValueKind.ExpandString)
         fonts.SetValue("D", 7, RegistryValueKind.DWord)
         fonts.SetValue("M", {"gone3.ttf", "more"}, RegistryValueKind.MultiString)
+        fonts.SetValue("B", New Byte() {10, 31, 255}, RegistryValueKind.Binary)
+        fonts.SetValue("Q", 9007199254740993L, RegistryValueKind.QWord)
         ModActiveX.WriteBackUpEntries("675^^^^2^^^^software\x^^^^Old^^^^1^^^^c:\old.exe^^^^Long ago")
         RepairOnly(frm, frm.PicFontFiles, frm.PicInvalidShorcuts)
         Assert.Empty(Reopened(Registry.LocalMachine, sFonts).GetValueNames())
@@ -232,7 +234,7 @@ Public Class RepairTests
         AnswerMessageBoxes(frm)
 
         Click(frm.Button3)
-        Assert.Equal(6, BackupRecords().Count)
+        Assert.Equal(8, BackupRecords().Count)
         frm.cmbRestoreDateRegistry.SelectedIndex = 1
         Click(frm.Button3)
 
@@ -241,8 +243,35 @@ Public Class RepairTests
         Assert.Equal("%SystemRoot%\Fonts\gone2.ttf", Reopened(Registry.LocalMachine, sFonts).GetValue("E", "", RegistryValueOptions.DoNotExpandEnvironmentNames))
         Assert.Equal(7, Reopened(Registry.LocalMachine, sFonts).GetValue("D"))
         Assert.Equal({"gone3.ttf", "more"}, Reopened(Registry.LocalMachine, sFonts).GetValue("M"))
+        Assert.Equal(New Byte() {10, 31, 255}, Reopened(Registry.LocalMachine, sFonts).GetValue("B"))
+        Assert.Equal(9007199254740993L, Reopened(Registry.LocalMachine, sFonts).GetValue("Q"))
         Assert.True(File.Exists(Path.Combine(sDesktop, "gone.lnk")))
         Assert.Equal({"Long ago"}, BackupRecords().Select(Function(r) r(6)))
         Assert.Equal({"Long ago"}, frm.cmbRestoreDateRegistry.Items.Cast(Of String)())
+
+        ' The key of "Long ago" is gone, so its value can't be written back and its entry stays.
+        frm.cmbRestoreDateRegistry.SelectedIndex = 0
+        Click(frm.Button3)
+        Assert.Equal({"Long ago"}, BackupRecords().Select(Function(r) r(6)))
+    End Sub
+
+    <Fact>
+    Public Sub J19_RestoreStoppedByBrokenLineUnlocksWindowAndBackupFile()
+        Scenario("0", NameOf(RestoreStopped))
+    End Sub
+
+    Public Shared Sub RestoreStopped(ByVal frm As FrmRegistryCleaner)
+        ModActiveX.WriteBackUpEntries("675^^^^2^^^^software\x^^^^v^^^^1^^^^c:\a.exe^^^^Monday")
+        ModActiveX.WriteBackUpEntries("a line of fewer than seven fields")
+        Click(frm.BtnRestoreCenter)
+        frm.cmbRestoreDateRegistry.SelectedIndex = 0
+        Click(frm.Button3)
+        Assert.True(frm.Button3.Enabled And frm.BtnRestoreCenter.Enabled And frm.BtnOptimize.Visible)
+        Assert.Equal(Cursors.Default, frm.Cursor)
+        ' The next repair can still write its backup record.
+        Plant(Registry.CurrentUser, "Software\Microsoft\Windows\CurrentVersion\Run", "Gone", Missing("gone.exe"))
+        Click(frm.BtnOptimize)
+        RepairOnly(frm, frm.PicStartUpPrograms)
+        Assert.Contains("Gone", RepairedNames("675"))
     End Sub
 End Class
