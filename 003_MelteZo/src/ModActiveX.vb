@@ -312,14 +312,14 @@ Module ModActiveX
                 sNameORValue = Replace(sNameORValue, "%windir%", sDestpath)
             ElseIf InStr(1, sNameORValue, "%HomeDrive%") > 0 Then
                 sDestpath = GetSpecialFolder(SPECIAL_FOLDER.WINDOWS)
-                ' The whole value is replaced by the drive root, e.g. "c:\", not just the token.
-                sNameORValue = Mid(sDestpath, 1, 3)
+                ' The token is replaced by the drive, e.g. "c:", and the rest of the path is kept.
+                sNameORValue = Replace(sNameORValue, "%HomeDrive%", Mid(sDestpath, 1, 2))
             ElseIf InStr(1, sNameORValue, "%SystemDrive%") > 0 Then
                 sDestpath = GetSpecialFolder(SPECIAL_FOLDER.WINDOWS)
-                sNameORValue = Mid(sDestpath, 1, 3)
+                sNameORValue = Replace(sNameORValue, "%SystemDrive%", Mid(sDestpath, 1, 2))
             ElseIf InStr(1, sNameORValue, "%RootDrive%") > 0 Then
                 sDestpath = GetSpecialFolder(SPECIAL_FOLDER.WINDOWS)
-                sNameORValue = Mid(sDestpath, 1, 3)
+                sNameORValue = Replace(sNameORValue, "%RootDrive%", Mid(sDestpath, 1, 2))
             ElseIf InStr(1, sNameORValue, "%USERPROFILE%") > 0 Then
                 sDestpath = GetSpecialFolder(SPECIAL_FOLDER.DESKTOP)
                 sDestpath = Replace(sDestpath, "\Desktop", "")
@@ -415,7 +415,7 @@ Module ModActiveX
             ' If a backslash follows the last dot, the dot belongs to a folder name and the whole
             ' value is kept; otherwise the value is cut just after the extension, so "c:\app\a.exe
             ' /s" becomes "c:\app\a.exe".
-            iIndex = InStrRev(sKeyData, ".", Len(sKeyData))
+            iIndex = InStrRev(sKeyData, ".")
             If iIndex > 0 Then
                 If InStr(iIndex, sKeyData, "\") > 0 Then
                     sFile = sKeyData

@@ -187,7 +187,7 @@ NextSubKey:
             End If
 
             ' remove unncessary "\"
-            Do While Mid(sFilePath, Len(sFilePath), 1) = "\"
+            Do While Right(sFilePath, 1) = "\"
                 ' Trailing backslashes are dropped so that a folder like "C:\App\" is tested as
                 ' "C:\App".
                 sFilePath = Mid(sFilePath, 1, Len(sFilePath) - 1)
@@ -230,9 +230,10 @@ NextSubKey:
 #Region "Function GetCorrectFileData"
 
     ''' <summary>
-    ''' Strips arguments from a command line by dropping the text from the last comma, then from the
-    ''' last "/". For example, "C:\App\setup.exe /x,0" gives "C:\App\setup.exe", and
-    ''' "C:\App\app.exe,0" gives "C:\App\app.exe".
+    ''' Strips arguments from a command line by dropping the text from the last comma after the last
+    ''' backslash, then from the last "/", then from the first " -" that starts an argument. For
+    ''' example, "C:\App\setup.exe /x,0" gives "C:\App\setup.exe", "C:\App\app.exe,0" gives
+    ''' "C:\App\app.exe", and "C:\Foo, Inc\un.exe -f"C:\x.isu"" gives "C:\Foo, Inc\un.exe".
     ''' </summary>
     Private Function GetCorrectFileData(ByVal sFileName As String) As String
 
@@ -243,7 +244,7 @@ NextSubKey:
 
             lPos = InStrRev(sFileName, ",", Len(sFileName))
 
-            If lPos > 0 Then
+            If lPos > InStrRev(sFileName, "\", Len(sFileName)) Then
                 sFile = Mid$(sFileName, 1, lPos - 1)
             Else
                 sFile = sFileName
@@ -253,6 +254,12 @@ NextSubKey:
 
             If lPos > 0 Then
                 sFile = Mid$(sFile, 1, lPos - 1)
+            End If
+
+            lPos = System.Text.RegularExpressions.Regex.Match(sFile, " -\S").Index
+
+            If lPos > 0 Then
+                sFile = Mid$(sFile, 1, lPos)
             End If
 
             GetCorrectFileData = Trim(sFile)

@@ -123,7 +123,7 @@ Module ModSharedProgFiles
                 If sFilePath <> "" Then
                     ' Trailing backslashes are removed, so a folder entry like C:\Tools\ is tested
                     ' as C:\Tools.
-                    Do While Mid$(sFilePath, Len(sFilePath), 1) = "\"
+                    Do While Right$(sFilePath, 1) = "\"
                         sFilePath = Mid$(sFilePath, 1, Len(sFilePath) - 1)
                         Windows.Forms.Application.DoEvents()
                     Loop
@@ -180,7 +180,7 @@ Module ModSharedProgFiles
                 End If
 
                 If sFilePath <> "" Then
-                    Do While Mid$(sFilePath, Len(sFilePath), 1) = "\"
+                    Do While Right$(sFilePath, 1) = "\"
                         sFilePath = Mid$(sFilePath, 1, Len(sFilePath) - 1)
                         Windows.Forms.Application.DoEvents()
                     Loop

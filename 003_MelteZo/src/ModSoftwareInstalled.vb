@@ -106,7 +106,7 @@ Module ModSoftwareInstalled
                                 End If
                                 ' A trailing backslash is removed so that a folder entry like
                                 ' C:\App\ tests the folder itself.
-                                Do While Mid$(sFilePath, Len(sFilePath), 1) = "\"
+                                Do While Right$(sFilePath, 1) = "\"
                                     sFilePath = Mid$(sFilePath, 1, Len(sFilePath) - 1)
                                     Windows.Forms.Application.DoEvents()
                                 Loop

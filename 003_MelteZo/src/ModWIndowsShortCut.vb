@@ -27,14 +27,14 @@ Module ModWIndowsShortCut
             aryFiles = Directory.GetFiles(sFolScan)
             For Each sTmp In aryFiles
                 If bCancelRegistryScanning = True Then Exit Sub
-                ' The test looks for .lnk anywhere in the full path and ignores case.
-                If InStr(1, sTmp, ".lnk", CompareMethod.Text) > 0 Then
+                ' Only files whose extension is .lnk are read, in any case.
+                If Path.GetExtension(sTmp) = ".lnk" Then
                     sCurrentLink = CType(objShell.CreateShortcut(sTmp), IWshRuntimeLibrary.IWshShortcut)
                     sObjPath = sCurrentLink.TargetPath
                     ShowScanningStatus(sObjPath)
-                    ' Both Dir calls must come back empty. The first finds files and the second
-                    ' also finds folders, so shortcuts to existing folders are not reported.
-                    If Dir(sObjPath, FileAttribute.Normal) = "" And (Dir(sObjPath, FileAttribute.Directory) = "") Then
+                    ' The target must be neither a file nor a folder, so shortcuts to existing
+                    ' folders are not reported; an empty target or a missing drive is neither.
+                    If Not File.Exists(sObjPath) And Not Directory.Exists(sObjPath) Then
                         ' The shortcut's own path is passed in the hive position and its target in
                         ' the key position.
                         RepairRegistryError("29", sTmp, sObjPath, "", 3004429, "")

@@ -44,13 +44,16 @@ Public Class RepairTests
         Assert.Empty(BackupRecords())
     End Sub
 
-    ''' <summary>ActiveX and COM: .ocx, .ax, .exe and .dll values under a class id.</summary>
+    ''' <summary>
+    ''' ActiveX and COM: .ocx, .ax, .exe and .dll values under a class id; a drive token keeps the
+    ''' path after it (the drive is "" under Mono).
+    ''' </summary>
     Private Shared Sub ClassIdsRepaired(ByVal frm As FrmRegistryCleaner, ByVal root As RegistryKey, ByVal sClassIds As String, ByVal pic As PictureBox, ByVal sSection As String)
-        Plant(root, sClassIds & "\{2}\InprocServer32", "A", Missing("a.ocx"), "B", Missing("b.ax"), "C", Missing("c.exe"), "D", Missing("d.dll"), "Here", Present("here.dll"))
+        Plant(root, sClassIds & "\{2}\InprocServer32", "A", Missing("a.ocx"), "B", Missing("b.ax"), "C", Missing("c.exe"), "D", Missing("d.dll"), "E", "%SystemDrive%" & Missing("e.dll"), "Here", Present("here.dll"))
         RepairOnly(frm, pic)
         Assert.Equal({"Here"}, Reopened(root, sClassIds & "\{2}\InprocServer32").GetValueNames())
-        Assert.Equal({"A", "B", "C", "D"}, RepairedNames(sSection))
-        Assert.Equal("4", frm.lblRegistryErrors.Text)
+        Assert.Equal({"A", "B", "C", "D", "E"}, RepairedNames(sSection))
+        Assert.Equal("5", frm.lblRegistryErrors.Text)
     End Sub
 
     <Fact>
@@ -80,7 +83,7 @@ Public Class RepairTests
         Const sAppPaths As String = "SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\"
         Dim sHere As String = Present("here.exe")
         Plant(Registry.LocalMachine, sAppPaths & "gone.exe", "", Missing("gone.exe"), "Path", FilesFolder & ";" & FilesFolder & "\;")
-        Plant(Registry.LocalMachine, sAppPaths & "here.exe", "", sHere, "Path", FilesFolder & ";" & Missing("nodir"))
+        Plant(Registry.LocalMachine, sAppPaths & "here.exe", "", sHere, "Path", FilesFolder & ";\;" & Missing("nodir"))
         RepairOnly(frm, frm.PicSoftwaresInstalled)
         Assert.Equal("", Reopened(Registry.LocalMachine, sAppPaths & "gone.exe").GetValue(""))
         Assert.Equal(FilesFolder & ";" & FilesFolder & "\;", Reopened(Registry.LocalMachine, sAppPaths & "gone.exe").GetValue("Path"))
@@ -162,12 +165,27 @@ Public Class RepairTests
         Directory.CreateDirectory(sDesktop)
         WriteShortcut(Path.Combine(sDesktop, "gone.lnk"), Missing("gone.txt"))
         WriteShortcut(Path.Combine(sDesktop, "here.lnk"), Present("here.txt"))
+        WriteShortcut(Path.Combine(sDesktop, "empty.lnk"), "")
+        Dim iErrors As Integer = ScanFolderErrors()
         RepairOnly(frm, frm.PicInvalidShorcuts)
         Assert.Equal({"here.lnk"}, Directory.GetFiles(sDesktop).Select(Function(f) Path.GetFileName(f)))
-        Dim record As String() = Assert.Single(BackupRecords())
-        Assert.Equal({"29", "gone.lnk", Missing("gone.txt")}, {record(0), Path.GetFileName(record(1)), record(3)})
-        Assert.Equal(New FileInfo(Path.Combine(sDesktop, "here.lnk")).Length, New FileInfo(Path.Combine(Application.StartupPath, "torrinor_pcerrors", record(2))).Length)
+        Dim records As String()() = BackupRecords().OrderBy(Function(r) Path.GetFileName(r(1))).ToArray()
+        Assert.Equal({"empty.lnk", "gone.lnk"}, records.Select(Function(r) Path.GetFileName(r(1))))
+        Assert.Equal({"29", Missing("gone.txt")}, {records(1)(0), records(1)(3)})
+        Assert.Equal(New FileInfo(Path.Combine(sDesktop, "here.lnk")).Length, New FileInfo(Path.Combine(Application.StartupPath, "torrinor_pcerrors", records(1)(2))).Length)
+
+        ' A file that only holds .lnk in its name is passed over: a second pass logs no more errors
+        ' than the first (the special folders that are "" under Mono log one each).
+        Dim iFirstPass As Integer = ScanFolderErrors() - iErrors
+        File.WriteAllText(Path.Combine(sDesktop, "notes.lnk.txt"), "x")
+        Click(frm.btnRepairNow)
+        Assert.Equal(iErrors + 2 * iFirstPass, ScanFolderErrors())
     End Sub
+
+    Private Shared Function ScanFolderErrors() As Integer
+        Dim sLog As String = Path.Combine(Application.StartupPath, "ErrorLogFile.txt")
+        Return If(File.Exists(sLog), File.ReadAllLines(sLog).Count(Function(l) l.Contains(" - ScanFolder - ")), 0)
+    End Function
 
     <Fact>
     Public Sub J9_StartTwoRepairsOnlyCommonSectionsAndEnds()
