@@ -145,15 +145,15 @@ Module ModActiveX
     End Function
     Public Sub WaitForSomeSeconds(ByVal lSecondWait As Integer)
         Dim TotalSec As Long
-        Dim lDateTime As String
+        Dim lDateTime As Date
         Try
-            lDateTime = Date.Now.TimeOfDay.ToString
+            lDateTime = Date.Now
 
             Do
 
-                ' Elapsed seconds are measured from the time of day at the start, and DoEvents
-                ' keeps the form running while waiting.
-                TotalSec = DateDiff("s", lDateTime, Date.Now.TimeOfDay.ToString)
+                ' Elapsed seconds are measured from the date and time at the start, so a wait
+                ' across midnight ends too, and DoEvents keeps the form running while waiting.
+                TotalSec = DateDiff("s", lDateTime, Date.Now)
                 If TotalSec >= lSecondWait Then
                     Exit Do
                 End If
@@ -237,9 +237,11 @@ Module ModActiveX
                 If Not sKeyFullPath Is Nothing Then
                     'read the key values now
                     GetActiveXSubkeys(sKeyFullPath)
+                    sKeyFullPath.Close()
                 End If
             End If
-            ' Clears the shared module-level keys once the scan ends.
+            ' Clears the shared module-level keys once the scan ends. The root is one of the
+            ' predefined Registry keys, which are never closed.
             ObjRegPath = Nothing
             sKeyFullPath = Nothing
         Catch ex As Exception
@@ -265,6 +267,7 @@ Module ModActiveX
                         If (ObjSubKey.SubKeyCount > 0) Then
                             GetActiveXSubkeys((ObjSubKey))
                         End If
+                        ObjSubKey.Close()
                     End If
                 End If
                 ' Keeps the form responsive and lets the cancel button set bCancelRegistryScanning

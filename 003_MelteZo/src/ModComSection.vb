@@ -16,11 +16,14 @@ Friend Module ModComSection
                 'read subkey
                 sKeyFullPath = ObjRegPath.OpenSubKey("SOFTWARE\Classes\CLSID", True)
 
-                If Not sKeyFullPath Is Nothing Then GetSubSectionSubkeys(sKeyFullPath) 'Class ID Root Key
+                If Not sKeyFullPath Is Nothing Then
+                    GetSubSectionSubkeys(sKeyFullPath) 'Class ID Root Key
+                    sKeyFullPath.Close()
+                End If
             End If
 
             ' These module-level fields are shared with the other scans, so they are cleared when
-            ' this one ends.
+            ' this one ends. The root is a predefined Registry key, which is never closed.
             ObjRegPath = Nothing
             sKeyFullPath = Nothing
 
@@ -59,6 +62,7 @@ Friend Module ModComSection
 
                     'Check for SubKeys
                     If ObjSection.SubKeyCount > 0 Then GetSubSectionSubkeys(ObjSection)
+                    ObjSection.Close()
                 End If
 
 NextSubKey:

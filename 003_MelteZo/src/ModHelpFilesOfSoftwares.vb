@@ -18,7 +18,10 @@ Friend Module ModHelpFilesOfSoftwares
 
                 ' This reads as (sKeyFullPath Is Nothing) = False, the same test as Not Is Nothing
                 ' below.
-                If sKeyFullPath Is Nothing = False Then GetHelpFilesKeyValue(sKeyFullPath)
+                If sKeyFullPath Is Nothing = False Then
+                    GetHelpFilesKeyValue(sKeyFullPath)
+                    sKeyFullPath.Close()
+                End If
             End If
 
             'Free Key object
@@ -33,8 +36,12 @@ Friend Module ModHelpFilesOfSoftwares
                 'read subkey
                 sKeyFullPath = ObjRegPath.OpenSubKey("SOFTWARE\Microsoft\Windows\HTML Help", True)
 
-                If Not sKeyFullPath Is Nothing Then GetHelpFilesKeyValue(sKeyFullPath)
+                If Not sKeyFullPath Is Nothing Then
+                    GetHelpFilesKeyValue(sKeyFullPath)
+                    sKeyFullPath.Close()
+                End If
             End If
+            sKeyFullPath = Nothing
 
         Catch ex As Exception
             MakeErroLog(CStr(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString()), CInt(Err.Number), CStr(Err.Description), "ScanHelpFiles", "ModHelpFilesOfSoftwares", "MelteZo")

@@ -21,6 +21,7 @@ Friend Module ModImproperUninstalled
                 If sKeyFullPath Is Nothing Then GoTo ExitSub
 
                 GetUninstallSubkeys(sKeyFullPath)
+                sKeyFullPath.Close()
             End If
 
 ExitSub:
@@ -65,6 +66,7 @@ ExitSub:
 
                     'Check for SubKeys
                     If ObjSection.SubKeyCount > 0 Then GetUninstallSubkeys(ObjSection)
+                    ObjSection.Close()
                 End If
 NextSubKey:
                 System.Windows.Forms.Application.DoEvents()

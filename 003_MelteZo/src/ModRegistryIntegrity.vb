@@ -23,6 +23,7 @@ Module ModRegistryIntegrity
             If sKeyFullPath Is Nothing Then GoTo ExitSub
 
             GetRegistryIntegritySubkeys(sKeyFullPath)
+            sKeyFullPath.Close()
 
 ExitSub:
             ObjRegPath = Nothing
@@ -63,6 +64,7 @@ ExitSub:
 
                     'Check for SubKeys
                     If ObjSection.SubKeyCount > 0 Then GetRegistryIntegritySubkeys(ObjSection)
+                    ObjSection.Close()
                 End If
 
                 System.Windows.Forms.Application.DoEvents()

@@ -274,6 +274,11 @@ Module ModRegistryScanner
 
             MakeFolder(Application.StartupPath & sBackUp_Fol_GLB)
 
+            ' A number already taken by an earlier backup is passed over, so no copy is overwritten.
+            Do While Dir(Application.StartupPath & sBackUp_Fol_GLB & "\" & CStr(iDeleteCount), FileAttribute.Normal) <> ""
+                iDeleteCount = iDeleteCount + 1
+            Loop
+
             iBackupFileName = Application.StartupPath & sBackUp_Fol_GLB & "\" & CStr(iDeleteCount)
 
             FileSystem.FileCopy(sSourceFile, iBackupFileName)

@@ -28,6 +28,7 @@ Module ModSharedProgFiles
                     ' GetSharedToolsSubkeys only reads values of the keys beneath it.
                     GetSharedToolsKeyValue(sKeyFullPath, sRootDrive, "SOFTWARE\Microsoft\Shared Tools")
                     GetSharedToolsSubkeys(sKeyFullPath, sRootDrive, "SOFTWARE\Microsoft\Shared Tools")
+                    sKeyFullPath.Close()
                 End If
             End If
             sKeyFullPath = Nothing
@@ -38,6 +39,7 @@ Module ModSharedProgFiles
                     ' Under SharedDlls the value name is the file path and the data is a usage
                     ' count, so this pass uses the variant that tests names.
                     GetSharedTools_2_KeyValue(sKeyFullPath, sRootDrive, "SOFTWARE\Microsoft\Windows\CurrentVersion\SharedDlls")
+                    sKeyFullPath.Close()
                 End If
             End If
             ObjRegPath = Nothing
@@ -71,6 +73,7 @@ Module ModSharedProgFiles
                         If sTmpKey.SubKeyCount > 0 Then
                             GetSharedToolsSubkeys(sTmpKey, sRootDrive, sScanSection)
                         End If
+                        sTmpKey.Close()
                     End If
                 End If
                 ' Lets the form repaint and process a cancel click between keys, which is how

@@ -22,6 +22,7 @@ Module ModSoftwareInstalled
                 sRootDrive = Trim$(GetSpecialFolder(SPECIAL_FOLDER.ROOT_DRIVE))
                 If sKeyFullPath IsNot Nothing Then
                     GetApplicationPathsSubkeys(sKeyFullPath, sRootDrive)
+                    sKeyFullPath.Close()
                 End If
             End If
             ObjRegPath = Nothing
@@ -54,6 +55,7 @@ Module ModSoftwareInstalled
                         If sTmpKey.SubKeyCount > 0 Then
                             GetApplicationPathsSubkeys(sTmpKey, sRootDrive)
                         End If
+                        sTmpKey.Close()
                     End If
                 End If
                 Windows.Forms.Application.DoEvents()

@@ -24,14 +24,20 @@ Module ModWindowsFonts
                 ' The key is opened writable. A refused open jumps to the Catch, so the Windows NT
                 ' Fonts key is not scanned either.
                 sKeyFullPath = ObjRegPath.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Fonts", True)
-                If sKeyFullPath IsNot Nothing Then GetWindowFontsKeyValue(sKeyFullPath, sWinDir)
+                If sKeyFullPath IsNot Nothing Then
+                    GetWindowFontsKeyValue(sKeyFullPath, sWinDir)
+                    sKeyFullPath.Close()
+                End If
             End If
             sKeyFullPath = Nothing
 
             ObjRegPath = GetMainKey("HKEY_LOCAL_MACHINE")
             If IsKeyHasFullPermission(ObjRegPath, "") = True Then
                 sKeyFullPath = ObjRegPath.OpenSubKey("SOFTWARE\Microsoft\Windows NT\CurrentVersion\Fonts", True)
-                If sKeyFullPath IsNot Nothing Then GetWindowFontsKeyValue(sKeyFullPath, sWinDir)
+                If sKeyFullPath IsNot Nothing Then
+                    GetWindowFontsKeyValue(sKeyFullPath, sWinDir)
+                    sKeyFullPath.Close()
+                End If
             End If
             ObjRegPath = Nothing
             sKeyFullPath = Nothing

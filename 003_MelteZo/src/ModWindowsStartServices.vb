@@ -18,13 +18,19 @@ Module ModWindowsStartServices
             ObjRegPath = GetMainKey("HKEY_CURRENT_USER")
             If IsKeyHasFullPermission(ObjRegPath, "") = True Then
                 sKeyFullPath = ObjRegPath.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
-                If sKeyFullPath IsNot Nothing Then GetStartupProgramsKeyValue(sKeyFullPath)
+                If sKeyFullPath IsNot Nothing Then
+                    GetStartupProgramsKeyValue(sKeyFullPath)
+                    sKeyFullPath.Close()
+                End If
             End If
             sKeyFullPath = Nothing
             ObjRegPath = GetMainKey("HKEY_LOCAL_MACHINE")
             If IsKeyHasFullPermission(ObjRegPath, "") = True Then
                 sKeyFullPath = ObjRegPath.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
-                If sKeyFullPath IsNot Nothing Then GetStartupProgramsKeyValue(sKeyFullPath)
+                If sKeyFullPath IsNot Nothing Then
+                    GetStartupProgramsKeyValue(sKeyFullPath)
+                    sKeyFullPath.Close()
+                End If
             End If
             ObjRegPath = Nothing
             sKeyFullPath = Nothing
