@@ -624,7 +624,7 @@ Public Class FrmRegistryCleaner
             ' the backup folder under the startup path, and field 1 is where it is copied back to.
             ' The copy runs before the delete, so if FileCopy throws, the saved copy is kept.
             ' The result tells whether the entry was restored; a failure returns False.
-            If sArray(0) = "29" Then
+            If sArray(0) = sWIndowsShorCuts Then
                 FileCopy(System.Windows.Forms.Application.StartupPath & sBackUp_Fol_GLB & "\" & sArray(2), sArray(1))
                 DeleteFileCompletely(System.Windows.Forms.Application.StartupPath & sBackUp_Fol_GLB & "\" & sArray(2), False)
                 RestoreErrors = True

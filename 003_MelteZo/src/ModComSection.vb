@@ -154,7 +154,7 @@ NextSubKey:
                             If IsFilePresentAtDestination(sFileDataPath) = False Then
 
                                 ' repair registry entry
-                                RepairRegistryError("2301", sMainKey, sKeyPath, sKeyName, CInt(RootKey.GetValueKind(sKeyName)), sKeyData)
+                                RepairRegistryError(sComSection, sMainKey, sKeyPath, sKeyName, CInt(RootKey.GetValueKind(sKeyName)), sKeyData)
 
                             End If
                         End If

@@ -121,7 +121,7 @@ Friend Module ModHelpFilesOfSoftwares
                         If IsFilePresentAtDestination(sFullFilePath) = False Then
 
                             ' repair registry entry
-                            RepairRegistryError("443250", sMainKey, sKeyPath, sKeyName, CInt(RootKey.GetValueKind(sKeyName)), sKeyData)
+                            RepairRegistryError(sHelpFiles, sMainKey, sKeyPath, sKeyName, CInt(RootKey.GetValueKind(sKeyName)), sKeyData)
 
                         End If
                     End If

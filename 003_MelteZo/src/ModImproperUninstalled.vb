@@ -212,7 +212,7 @@ NextSubKey:
                     If IsFilePresentAtDestination(sFilePath) = False Then
 
                         'repair registry entry
-                        RepairRegistryError("37", sMainKey, sKeyPath, sKeyName, CInt(RootKey.GetValueKind(sKeyName)), sKeyData)
+                        RepairRegistryError(sUninstallSection, sMainKey, sKeyPath, sKeyName, CInt(RootKey.GetValueKind(sKeyName)), sKeyData)
                     End If
 
                     ' Drive roots are distinct, so once one drive matches, no other drive can.

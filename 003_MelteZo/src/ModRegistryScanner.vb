@@ -210,7 +210,7 @@ Module ModRegistryScanner
 
             Select Case sSection
 
-                Case "29"
+                Case sWIndowsShorCuts
 
                     DeleteShourcutFile(sMainKey, sKeyPath)
 
@@ -287,7 +287,7 @@ Module ModRegistryScanner
             ' the path slot, the target takes the name slot, and type and data are left empty.
             ' Only the file name is stored, so a restore must rebuild the folder from StartupPath
             ' and sBackUp_Fol_GLB.
-            sBackDateString = "29" & "^^^^" & sSourceFile & "^^^^" & System.IO.Path.GetFileName(iBackupFileName) & "^^^^" & sTarget & "^^^^^^^^^^^^" & sRegistry_BackDate
+            sBackDateString = sWIndowsShorCuts & "^^^^" & sSourceFile & "^^^^" & System.IO.Path.GetFileName(iBackupFileName) & "^^^^" & sTarget & "^^^^^^^^^^^^" & sRegistry_BackDate
 
             WriteBackUpEntries(sBackDateString)
 

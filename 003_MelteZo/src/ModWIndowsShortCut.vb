@@ -37,7 +37,7 @@ Module ModWIndowsShortCut
                     If Not File.Exists(sObjPath) And Not Directory.Exists(sObjPath) Then
                         ' The shortcut's own path is passed in the hive position and its target in
                         ' the key position.
-                        RepairRegistryError("29", sTmp, sObjPath, "", 3004429, "")
+                        RepairRegistryError(sWIndowsShorCuts, sTmp, sObjPath, "", 3004429, "")
                     End If
                     sCurrentLink = Nothing
                     sObjPath = Nothing
