@@ -132,7 +132,7 @@ Module ModActiveX
             If sFilePath = "" Then
                 Exit Function
             End If
-            If Dir(sFilePath.ToString, FileAttribute.Normal) <> "" Then
+            If Dir(sFilePath, FileAttribute.Normal) <> "" Then
                 It = Drawing.Icon.ExtractAssociatedIcon(sFilePath)
                 GetIcon = It.ToBitmap()
             Else
@@ -263,9 +263,9 @@ Module ModActiveX
                     ObjSubKey = sRootKey.OpenSubKey(Subs, True)
                     If Not ObjSubKey Is Nothing Then
                         'read the key values
-                        GetActiveXKeyValue((ObjSubKey))
+                        GetActiveXKeyValue(ObjSubKey)
                         If (ObjSubKey.SubKeyCount > 0) Then
-                            GetActiveXSubkeys((ObjSubKey))
+                            GetActiveXSubkeys(ObjSubKey)
                         End If
                         ObjSubKey.Close()
                     End If

@@ -28,7 +28,7 @@ Friend Module ModComSection
             sKeyFullPath = Nothing
 
         Catch ex As Exception
-            MakeErroLog(CStr(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString()), CInt(Err.Number), CStr(Err.Description), "ScanSubSectionControl", "ModComSection", "MelteZo")
+            MakeErroLog(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString(), Err.Number, Err.Description, "ScanSubSectionControl", "ModComSection", "MelteZo")
         End Try
 
     End Sub
@@ -75,7 +75,7 @@ NextSubKey:
         Catch ex As Exception
             ' An exception ends only this level's loop; the caller's loop goes on with its next
             ' subkey.
-            MakeErroLog(CStr(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString()), CInt(Err.Number), CStr(Err.Description), "GetSubSectionSubkeys", "ModComSection", "MelteZo")
+            MakeErroLog(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString(), Err.Number, Err.Description, "GetSubSectionSubkeys", "ModComSection", "MelteZo")
         End Try
 
     End Sub
@@ -154,7 +154,7 @@ NextSubKey:
                             If IsFilePresentAtDestination(sFileDataPath) = False Then
 
                                 ' repair registry entry
-                                RepairRegistryError(sComSection, sMainKey, sKeyPath, sKeyName, CInt(RootKey.GetValueKind(sKeyName)), sKeyData)
+                                RepairRegistryError(sComSection, sMainKey, sKeyPath, sKeyName, RootKey.GetValueKind(sKeyName), sKeyData)
 
                             End If
                         End If
@@ -167,7 +167,7 @@ NextSubKey:
             Next
 
         Catch ex As Exception
-            MakeErroLog(CStr(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString()), CInt(Err.Number), CStr(Err.Description), "GetSubSectionKeyValue", "ModComSection", "MelteZo")
+            MakeErroLog(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString(), Err.Number, Err.Description, "GetSubSectionKeyValue", "ModComSection", "MelteZo")
         End Try
 
     End Sub

@@ -16,9 +16,7 @@ Friend Module ModHelpFilesOfSoftwares
                 'read subkey
                 sKeyFullPath = ObjRegPath.OpenSubKey("SOFTWARE\Microsoft\Windows\Help", True)
 
-                ' This reads as (sKeyFullPath Is Nothing) = False, the same test as Not Is Nothing
-                ' below.
-                If sKeyFullPath Is Nothing = False Then
+                If Not sKeyFullPath Is Nothing Then
                     GetHelpFilesKeyValue(sKeyFullPath)
                     sKeyFullPath.Close()
                 End If
@@ -44,7 +42,7 @@ Friend Module ModHelpFilesOfSoftwares
             sKeyFullPath = Nothing
 
         Catch ex As Exception
-            MakeErroLog(CStr(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString()), CInt(Err.Number), CStr(Err.Description), "ScanHelpFiles", "ModHelpFilesOfSoftwares", "MelteZo")
+            MakeErroLog(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString(), Err.Number, Err.Description, "ScanHelpFiles", "ModHelpFilesOfSoftwares", "MelteZo")
         End Try
 
     End Sub
@@ -121,7 +119,7 @@ Friend Module ModHelpFilesOfSoftwares
                         If IsFilePresentAtDestination(sFullFilePath) = False Then
 
                             ' repair registry entry
-                            RepairRegistryError(sHelpFiles, sMainKey, sKeyPath, sKeyName, CInt(RootKey.GetValueKind(sKeyName)), sKeyData)
+                            RepairRegistryError(sHelpFiles, sMainKey, sKeyPath, sKeyName, RootKey.GetValueKind(sKeyName), sKeyData)
 
                         End If
                     End If
@@ -131,7 +129,7 @@ Friend Module ModHelpFilesOfSoftwares
             Next
 
         Catch ex As Exception
-            MakeErroLog(CStr(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString()), CInt(Err.Number), CStr(Err.Description), "GetHelpFilesKeyValue", "ModHelpFilesOfSoftwares", "MelteZo")
+            MakeErroLog(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString(), Err.Number, Err.Description, "GetHelpFilesKeyValue", "ModHelpFilesOfSoftwares", "MelteZo")
         End Try
 
     End Sub

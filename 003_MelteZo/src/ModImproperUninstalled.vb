@@ -29,7 +29,7 @@ ExitSub:
             sKeyFullPath = Nothing
 
         Catch ex As Exception
-            MakeErroLog(CStr(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString()), CInt(Err.Number), CStr(Err.Description), "ScanUninstall", "ModImproperUninstalled", "MelteZo")
+            MakeErroLog(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString(), Err.Number, Err.Description, "ScanUninstall", "ModImproperUninstalled", "MelteZo")
         End Try
 
     End Sub
@@ -74,7 +74,7 @@ NextSubKey:
             Next
 
         Catch ex As Exception
-            MakeErroLog(CStr(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString()), CInt(Err.Number), CStr(Err.Description), "GetUninstallSubkeys", "ModImproperUninstalled", "MelteZo")
+            MakeErroLog(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString(), Err.Number, Err.Description, "GetUninstallSubkeys", "ModImproperUninstalled", "MelteZo")
         End Try
 
     End Sub
@@ -120,7 +120,7 @@ NextSubKey:
                         sKeyData = GetKeyData(RootKey, sMainKey, sKeyPath, sKeyName)
 
                         ' Get key type
-                        sKeyType = GetKeyType(CInt(RootKey.GetValueKind(sKeyName)))
+                        sKeyType = GetKeyType(RootKey.GetValueKind(sKeyName))
 
                         CheckUninstall(sKeyData, sKeyName, RootKey, sMainKey, sKeyPath, sKeyType)
 
@@ -131,7 +131,7 @@ NextSubKey:
                         sKeyData = GetKeyData(RootKey, sMainKey, sKeyPath, sKeyName)
 
                         ' Get key type
-                        sKeyType = GetKeyType(CInt(RootKey.GetValueKind(sKeyName)))
+                        sKeyType = GetKeyType(RootKey.GetValueKind(sKeyName))
 
                         ' Check Quiet uninstall Path Existence
                         CheckUninstall(sKeyData, sKeyName, RootKey, sMainKey, sKeyPath, sKeyType)
@@ -143,7 +143,7 @@ NextSubKey:
                         sKeyData = GetKeyData(RootKey, sMainKey, sKeyPath, sKeyName)
 
                         ' Get key type
-                        sKeyType = GetKeyType(CInt(RootKey.GetValueKind(sKeyName)))
+                        sKeyType = GetKeyType(RootKey.GetValueKind(sKeyName))
 
                         'check file Existence
                         CheckUninstall(sKeyData, sKeyName, RootKey, sMainKey, sKeyPath, sKeyType)
@@ -157,7 +157,7 @@ NextSubKey:
             sKeyData = vbNullString
 
         Catch ex As Exception
-            MakeErroLog(CStr(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString()), CInt(Err.Number), CStr(Err.Description), "GetUninstallKeyValue", "ModImproperUninstalled", "MelteZo")
+            MakeErroLog(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString(), Err.Number, Err.Description, "GetUninstallKeyValue", "ModImproperUninstalled", "MelteZo")
         End Try
 
     End Sub
@@ -212,7 +212,7 @@ NextSubKey:
                     If IsFilePresentAtDestination(sFilePath) = False Then
 
                         'repair registry entry
-                        RepairRegistryError(sUninstallSection, sMainKey, sKeyPath, sKeyName, CInt(RootKey.GetValueKind(sKeyName)), sKeyData)
+                        RepairRegistryError(sUninstallSection, sMainKey, sKeyPath, sKeyName, RootKey.GetValueKind(sKeyName), sKeyData)
                     End If
 
                     ' Drive roots are distinct, so once one drive matches, no other drive can.
@@ -222,7 +222,7 @@ NextSubKey:
             Next
 
         Catch ex As Exception
-            MakeErroLog(CStr(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString()), CInt(Err.Number), CStr(Err.Description), "CheckUninstall", "ModImproperUninstalled", "MelteZo")
+            MakeErroLog(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString(), Err.Number, Err.Description, "CheckUninstall", "ModImproperUninstalled", "MelteZo")
         End Try
 
     End Sub
@@ -269,7 +269,7 @@ NextSubKey:
         Catch ex As Exception
             ' On error, an empty string is returned after logging.
             GetCorrectFileData = ""
-            MakeErroLog(CStr(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString()), CInt(Err.Number), CStr(Err.Description), "GetCorrectFileData", "ModImproperUninstalled", "MelteZo")
+            MakeErroLog(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString(), Err.Number, Err.Description, "GetCorrectFileData", "ModImproperUninstalled", "MelteZo")
         End Try
 
     End Function

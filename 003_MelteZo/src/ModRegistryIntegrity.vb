@@ -30,7 +30,7 @@ ExitSub:
             sKeyFullPath = Nothing
 
         Catch ex As Exception
-            MakeErroLog(CStr(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString()), CInt(Err.Number), CStr(Err.Description), "ScanRegistryIntegrity", "ModRegistryIntegrity", "MelteZo")
+            MakeErroLog(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString(), Err.Number, Err.Description, "ScanRegistryIntegrity", "ModRegistryIntegrity", "MelteZo")
         End Try
 
     End Sub
@@ -72,7 +72,7 @@ ExitSub:
             Next
 
         Catch ex As Exception
-            MakeErroLog(CStr(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString()), CInt(Err.Number), CStr(Err.Description), "GetRegistryIntegritySubkeys", "ModRegistryIntegrity", "MelteZo")
+            MakeErroLog(Date.Now.ToLongDateString & " - " & Date.Now.ToLongTimeString(), Err.Number, Err.Description, "GetRegistryIntegritySubkeys", "ModRegistryIntegrity", "MelteZo")
         End Try
 
     End Sub

@@ -140,7 +140,7 @@ Module ModSharedProgFiles
                     If IsFilePresentAtDestination(sFilePath) = False Then
                         ' The report carries the original data rather than the cleaned path, so it
                         ' matches the registry value exactly as stored.
-                        RepairRegistryError(sProgramShradFiles, sRootKeyName, sKey, sKeyValue, CInt(RootKey.GetValueKind(sKeyValue)), sKeyData)
+                        RepairRegistryError(sProgramShradFiles, sRootKeyName, sKey, sKeyValue, RootKey.GetValueKind(sKeyValue), sKeyData)
                     End If
                 End If
                 Windows.Forms.Application.DoEvents()
@@ -193,7 +193,7 @@ Module ModSharedProgFiles
 
                 If InStr(1, sFilePath, sRootDrive, CompareMethod.Text) > 0 Then
                     If IsFilePresentAtDestination(sFilePath) = False Then
-                        RepairRegistryError(sProgramShradFiles, sRootKeyName, sKey, sKeyValue, CInt(RootKey.GetValueKind(sKeyValue)), sKeyData)
+                        RepairRegistryError(sProgramShradFiles, sRootKeyName, sKey, sKeyValue, RootKey.GetValueKind(sKeyValue), sKeyData)
                     End If
                 End If
                 Windows.Forms.Application.DoEvents()

@@ -117,7 +117,7 @@ Module ModSoftwareInstalled
                                     ' The whole value and its full data are reported for each
                                     ' missing piece. A value with two missing pieces is therefore
                                     ' reported twice.
-                                    RepairRegistryError(sSoftwareInstalled, sRootKeyName, sKey, sKeyValue, CInt(RootKey.GetValueKind(sKeyValue)), sKeyData)
+                                    RepairRegistryError(sSoftwareInstalled, sRootKeyName, sKey, sKeyValue, RootKey.GetValueKind(sKeyValue), sKeyData)
                                 End If
                             End If
                             Windows.Forms.Application.DoEvents()

@@ -77,7 +77,7 @@ Module ModWindowsFonts
                 End If
                 ShowScanningStatus(sFontFileName)
                 If IsFilePresentAtDestination(sFontFileName) = False Then
-                    RepairRegistryError(sWindowsFonts, sRootKeyName, sKey, sKeyValue, CInt(RootKey.GetValueKind(sKeyValue)), sKeyData)
+                    RepairRegistryError(sWindowsFonts, sRootKeyName, sKey, sKeyValue, RootKey.GetValueKind(sKeyValue), sKeyData)
                 End If
                 Windows.Forms.Application.DoEvents()
             Next

@@ -71,7 +71,7 @@ Module ModWindowsStartServices
                     If IsFilePresentAtDestination(sFilePath) = False Then
                         ' The raw data is reported rather than the expanded path, so the report
                         ' matches the value as stored.
-                        RepairRegistryError(sWindowsStartUp, sRootKeyName, sKey, sKeyValue, CInt(RootKey.GetValueKind(sKeyValue)), sKeyData)
+                        RepairRegistryError(sWindowsStartUp, sRootKeyName, sKey, sKeyValue, RootKey.GetValueKind(sKeyValue), sKeyData)
                     End If
                 End If
                 Windows.Forms.Application.DoEvents()
