@@ -41,20 +41,17 @@ Public Class FrmBackupSettings
         Dim hFileNum As Integer
         Try
 
-            Dim strFile As String = sTORRINOR_BACKUP_FILE
-            '
             sFilesToBack.Clear()
             '
             hFileNum = FreeFile()
             '
-            If Dir(strFile) <> "" Then
+            If Dir(sTORRINOR_BACKUP_FILE) <> "" Then
                 '
-                FileOpen(hFileNum, strFile, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
+                FileOpen(hFileNum, sTORRINOR_BACKUP_FILE, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
                 '
                 Do While Not EOF(hFileNum)
                     '
-                    Dim FileInfo As String = DecryptData(LineInput(hFileNum))
-                    sFilesToBack.Add(FileInfo)
+                    sFilesToBack.Add(DecryptData(LineInput(hFileNum)))
                 Loop
                 '
             End If
@@ -96,7 +93,7 @@ Public Class FrmBackupSettings
 
         Dim lCount As Integer
         Dim arrTemp() As String
-        Dim sPreviousDateTime, sCurrentDate, sFilePath As String
+        Dim sPreviousDateTime, sCurrentDate As String
         Dim bFileModified As Boolean
         Dim sExternalDevice As String
         Try
@@ -113,7 +110,6 @@ Public Class FrmBackupSettings
                 arrTemp = Split(sFilesToBack(lCount).ToString(), "^^^^")
                 '
                 sPreviousDateTime = arrTemp(2)
-                Dim pPassword As String
                 If CDbl(arrTemp(0)) = FILE_Type.File Then
                     '
                     sCurrentDate = GetLastWriteTime(arrTemp(1), True)
@@ -134,8 +130,7 @@ Public Class FrmBackupSettings
                 If bFileModified = True AndAlso IsFilePresent(arrTemp(1)) = True Then
                     '
                     Using zip1 As ZipFile = New ZipFile
-                        pPassword = GetSetting(Application.ProductName, Application.ProductName, "txtPassword1", "")
-                        zip1.Password = pPassword
+                        zip1.Password = GetSetting(Application.ProductName, Application.ProductName, "txtPassword1", "")
                         If CDbl(arrTemp(0)) = FILE_Type.File Then
                             zip1.AddFile(arrTemp(1), "")
                         Else
@@ -164,7 +159,7 @@ Public Class FrmBackupSettings
 
         Dim lCount As Integer
         Dim arrTemp() As String
-        Dim sPreviousDateTime, sCurrentDate, sFilePath As String
+        Dim sPreviousDateTime, sCurrentDate As String
         Dim bFileModified As Boolean
 
         Try
@@ -190,8 +185,6 @@ Public Class FrmBackupSettings
                 '
                 sPreviousDateTime = arrTemp(2)
                 '
-                Dim pPassword As String
-                '
 
                 If CDbl(arrTemp(0)) = FILE_Type.File Then
                     '
@@ -210,8 +203,7 @@ Public Class FrmBackupSettings
                     '
                     Using zip1 As ZipFile = New ZipFile
                         '
-                        pPassword = GetSetting(Application.ProductName, Application.ProductName, "txtBackup_FilePassword1", "")
-                        zip1.Password = pPassword
+                        zip1.Password = GetSetting(Application.ProductName, Application.ProductName, "txtBackup_FilePassword1", "")
                         '
                         If CDbl(arrTemp(0)) = FILE_Type.File Then
                             zip1.AddFile(arrTemp(1), "")
@@ -300,14 +292,12 @@ Public Class FrmBackupSettings
     Private Function GetLastWriteTime(ByVal sPath As String, ByVal bFile As Boolean) As String
         Try
             '
-            With Me
-                Select Case bFile
-                    Case True
-                        GetLastWriteTime = File.GetLastWriteTime(sPath).ToString
-                    Case False
-                        GetLastWriteTime = Directory.GetCreationTime(sPath).ToString
-                End Select
-            End With
+            Select Case bFile
+                Case True
+                    GetLastWriteTime = File.GetLastWriteTime(sPath).ToString
+                Case False
+                    GetLastWriteTime = Directory.GetCreationTime(sPath).ToString
+            End Select
             '
         Catch ex As Exception
             '
@@ -351,7 +341,7 @@ Public Class FrmBackupSettings
                     '
                     If lCount = lSubCount Then
                         '
-                        If file.FullName.ToString <> temp.FullName.ToString() Then
+                        If file.FullName <> temp.FullName Then
                             myArray = strFiles
                             Return True
                         Else
@@ -431,12 +421,9 @@ Public Class FrmBackupSettings
     Public Function EncryptData(ByVal sData As String) As String
         Try
             Dim sBuffer As Byte()
-            Dim sDataEn As String
             sBuffer = System.Text.Encoding.ASCII.GetBytes(sData)
             '
-            sDataEn = Convert.ToBase64String(sBuffer)
-            '
-            EncryptData = sDataEn
+            EncryptData = Convert.ToBase64String(sBuffer)
             '
         Catch ex As Exception
             Return sData
@@ -446,14 +433,11 @@ Public Class FrmBackupSettings
         Try
             '
             Dim sBuffer As Byte()
-            Dim sDataEn As String
 
 
             sBuffer = Convert.FromBase64String(sData)
             '
-            sDataEn = System.Text.Encoding.ASCII.GetString(sBuffer)
-            '
-            DecryptData = sDataEn
+            DecryptData = System.Text.Encoding.ASCII.GetString(sBuffer)
             '
         Catch ex As Exception
             Return sData
