@@ -96,26 +96,24 @@ Module ModActiveX
     ''' stored as '?'.
     ''' </summary>
     Public Function EncryptData(ByVal sData As String) As String
-        Dim asciiData() As Byte, sEncoded As String
+        Dim asciiData() As Byte
         Try
             ' Convert plain text into a byte array.
             asciiData = System.Text.Encoding.ASCII.GetBytes(sData)
             ' Encode into Base-64 using the Convert object
-            sEncoded = Convert.ToBase64String(asciiData)
-            Return sEncoded
+            Return Convert.ToBase64String(asciiData)
         Catch ex As Exception
             ' If encoding fails the text is written unchanged.
             Return sData
         End Try
     End Function
     Public Function DecryptData(ByVal sData As String) As String
-        Dim asciiData() As Byte, sDecoded As String
+        Dim asciiData() As Byte
         Try
             ' Decode the Base-64 text into a byte array.
             asciiData = Convert.FromBase64String(sData)
             ' Convert the byte array back into plain text
-            sDecoded = System.Text.Encoding.ASCII.GetString(asciiData)
-            Return sDecoded
+            Return System.Text.Encoding.ASCII.GetString(asciiData)
         Catch ex As Exception
             ' Lines that are not valid Base64 are returned as they are.
             Return sData
@@ -124,7 +122,6 @@ Module ModActiveX
     Public Function GetIcon(ByVal sFilePath As String) As Image
 
         Try
-            Dim It As Icon
             GetIcon = Nothing
             sFilePath = Replace(sFilePath, Chr(34), "")
             ' An empty path returns Nothing; a missing file or a failed extraction returns the
@@ -133,8 +130,7 @@ Module ModActiveX
                 Exit Function
             End If
             If Dir(sFilePath, FileAttribute.Normal) <> "" Then
-                It = Drawing.Icon.ExtractAssociatedIcon(sFilePath)
-                GetIcon = It.ToBitmap()
+                GetIcon = Drawing.Icon.ExtractAssociatedIcon(sFilePath).ToBitmap()
             Else
                 GetIcon = My.Resources.tool
             End If

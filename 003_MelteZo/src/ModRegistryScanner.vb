@@ -21,7 +21,6 @@ Module ModRegistryScanner
                 IsKeyHasFullPermission = True
                 WriteKey.Close()
                 WriteKey = Nothing
-                IsKeyHasFullPermission = True
             End If
 
         Catch se As System.Security.SecurityException
@@ -155,7 +154,6 @@ Module ModRegistryScanner
 
                     Dim KeyDataArray() As String
                     KeyDataArray = CType(RootKey.GetValue(sKeyName), String())
-                    KeyData = ""
 
                     ' Entries are joined with CRLF, which WriteMulti_SZ splits on when writing
                     ' back. An empty array makes this index throw, so the function returns "".
