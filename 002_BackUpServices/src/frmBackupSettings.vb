@@ -306,8 +306,8 @@ Public Class FrmBackupSettings
     End Function
     Private Function IsFolderToBeBackup(ByVal sSelPath As String) As Boolean
 
-        Static myArray() As System.IO.FileInfo
-        Dim strFiles() As System.IO.FileInfo
+        Static arrPreviousFiles() As System.IO.FileInfo
+        Dim arrFiles() As System.IO.FileInfo
         Dim lCount As Long
         Dim lSubCount As Long
         Dim hDir As System.IO.DirectoryInfo
@@ -316,33 +316,33 @@ Public Class FrmBackupSettings
             lCount = 0
             lSubCount = 0
             hDir = New System.IO.DirectoryInfo(sSelPath)
-            strFiles = hDir.GetFiles("*.*")
+            arrFiles = hDir.GetFiles("*.*")
             '
-            System.Array.Sort(strFiles, New clsCompareFileInfo)
+            System.Array.Sort(arrFiles, New clsCompareFileInfo)
             '
-            If myArray Is Nothing Then
-                myArray = strFiles
+            If arrPreviousFiles Is Nothing Then
+                arrPreviousFiles = arrFiles
                 Return False
             End If
             '
-            If strFiles.Length <> myArray.Length Then
-                myArray = strFiles
+            If arrFiles.Length <> arrPreviousFiles.Length Then
+                arrPreviousFiles = arrFiles
                 Return True
             End If
             '
-            For Each file As System.IO.FileInfo In strFiles
+            For Each file As System.IO.FileInfo In arrFiles
                 '
                 lCount = lCount + 1
                 lSubCount = 0
                 '
-                For Each temp As System.IO.FileInfo In myArray
+                For Each temp As System.IO.FileInfo In arrPreviousFiles
                     '
                     lSubCount = lSubCount + 1
                     '
                     If lCount = lSubCount Then
                         '
                         If file.FullName <> temp.FullName Then
-                            myArray = strFiles
+                            arrPreviousFiles = arrFiles
                             Return True
                         Else
                             Exit For
@@ -355,7 +355,7 @@ Public Class FrmBackupSettings
                 System.Windows.Forms.Application.DoEvents()
             Next
             '
-            myArray = strFiles
+            arrPreviousFiles = arrFiles
         Catch ex As Exception
             Me.MakeErroLog(DateTime.Now.ToLongDateString() & " - " & DateTime.Now.ToLongTimeString(), Err.Number, Err.Description, "IsFolderToBeBackup", "FrmBackupSettings", "BackUpServices")
 

@@ -250,8 +250,8 @@ Module ModRegistryScanner
     Private Sub DeleteShourcutFile(ByVal sSourceFile As String, ByVal sTarget As String)
         Dim iDeleteCount As Integer
         Dim rndNextFileName As Random
-        Dim iBackupFileName As String
-        Dim sBackDateString As String
+        Dim sBackupFileName As String
+        Dim sBackUpEntry As String
 
         Try
 
@@ -260,15 +260,15 @@ Module ModRegistryScanner
             ' The time string is reduced to its digits, for example "14:05:09" to "140509". That
             ' number is the exclusive upper bound for the random file name. Any other character
             ' left in it makes CInt throw, and then nothing is copied or deleted.
-            iBackupFileName = Replace(Date.Now.ToLongTimeString, ":", "")
-            iBackupFileName = Replace(iBackupFileName, "-", "")
-            iBackupFileName = Replace(iBackupFileName, "/", "")
-            iBackupFileName = Replace(iBackupFileName, "\", "")
-            iBackupFileName = Replace(iBackupFileName, "am", "")
-            iBackupFileName = Replace(iBackupFileName, "pm", "")
-            iBackupFileName = Trim(Replace(iBackupFileName, " ", ""))
+            sBackupFileName = Replace(Date.Now.ToLongTimeString, ":", "")
+            sBackupFileName = Replace(sBackupFileName, "-", "")
+            sBackupFileName = Replace(sBackupFileName, "/", "")
+            sBackupFileName = Replace(sBackupFileName, "\", "")
+            sBackupFileName = Replace(sBackupFileName, "am", "")
+            sBackupFileName = Replace(sBackupFileName, "pm", "")
+            sBackupFileName = Trim(Replace(sBackupFileName, " ", ""))
 
-            iDeleteCount = rndNextFileName.Next(CInt(iBackupFileName))
+            iDeleteCount = rndNextFileName.Next(CInt(sBackupFileName))
 
             MakeFolder(Application.StartupPath & sBackUp_Fol_GLB)
 
@@ -277,17 +277,17 @@ Module ModRegistryScanner
                 iDeleteCount = iDeleteCount + 1
             Loop
 
-            iBackupFileName = Application.StartupPath & sBackUp_Fol_GLB & "\" & CStr(iDeleteCount)
+            sBackupFileName = Application.StartupPath & sBackUp_Fol_GLB & "\" & CStr(iDeleteCount)
 
-            FileSystem.FileCopy(sSourceFile, iBackupFileName)
+            FileSystem.FileCopy(sSourceFile, sBackupFileName)
 
             ' This gives the same seven fields as a registry record. The backup file name takes
             ' the path slot, the target takes the name slot, and type and data are left empty.
             ' Only the file name is stored, so a restore must rebuild the folder from StartupPath
             ' and sBackUp_Fol_GLB.
-            sBackDateString = sWIndowsShorCuts & "^^^^" & sSourceFile & "^^^^" & System.IO.Path.GetFileName(iBackupFileName) & "^^^^" & sTarget & "^^^^^^^^^^^^" & sRegistry_BackDate
+            sBackUpEntry = sWIndowsShorCuts & "^^^^" & sSourceFile & "^^^^" & System.IO.Path.GetFileName(sBackupFileName) & "^^^^" & sTarget & "^^^^^^^^^^^^" & sRegistry_BackDate
 
-            WriteBackUpEntries(sBackDateString)
+            WriteBackUpEntries(sBackUpEntry)
 
             DeleteFileCompletely(sSourceFile, False)    'Delete with backup
 
